@@ -10,6 +10,8 @@ Module modDefine
     ''' Equals TARGET_DWM_02N. Keep the two in step.
     ''' </summary>
     Public Const DEF_TARGET As Short = 10
+    ' 対象製品
+    Public Const PRODUCT As Short = DEF_TARGET
     Public Const REV_FLG As Boolean = False
 
     '------------------------------------
@@ -128,6 +130,14 @@ Module modDefine
     Public Const TARGET_DWM_02 As Short = 8
     Public Const TARGET_DWT_B01N As Short = 9
     Public Const TARGET_DWM_02N As Short = 10
+
+    ' 製品定数 (TARGET と同値)
+    Public Const PRODUCT_DWT_B01 As Short = TARGET_DWT_B01
+    Public Const PRODUCT_DWR_S01D As Short = TARGET_DWR_S01D
+    Public Const PRODUCT_DWT_P01 As Short = TARGET_DWT_P01
+    Public Const PRODUCT_DWM_01 As Short = TARGET_DWM_01
+    Public Const PRODUCT_DWT_B01N As Short = TARGET_DWT_B01N
+    Public Const PRODUCT_DWM_02N As Short = TARGET_DWM_02N
 
     ' window関連定数
     ' COM Port 最大Open数
@@ -318,6 +328,12 @@ Module modDefine
     ''' </summary>
     Public Const STYLE_CONTINUOUTS As Integer = 2
     Public Const STYLE_MARQUEE As Integer = 3
+
+    ' Intel HEX レコードタイプ
+    Public Const RECORD_DATA As Short = 0
+    Public Const RECORD_EOF As Short = 1
+    Public Const RECORD_EXTEND_SEG As Short = 2
+    Public Const RECORD_EXTEND_LINEAR As Short = 4
 
     ' CPU Eeprom Address
     Public Const EEP_CH_PLAN_ADR As Integer = &H200
