@@ -15,9 +15,8 @@ Public Class FrmMain
             If keyDevice Is Nothing Then Return ""
             For Each strInstance As String In keyDevice.GetSubKeyNames()
                 Using keyParam = keyDevice.OpenSubKey(strInstance & PATH_DEVICE_PARAM)
-                    If keyParam IsNot Nothing AndAlso keyParam.GetValue(STR_PORTNAME) IsNot Nothing Then
-                        Return keyParam.GetValue(STR_PORTNAME)
-                    End If
+                    Dim objPort As Object = keyParam?.GetValue(STR_PORTNAME)
+                    If objPort IsNot Nothing Then Return objPort
                 End Using
             Next
         End Using
