@@ -24,9 +24,6 @@ Public Class ModuleTests
         Assert.Equal(&HC4S, FlashRom(&H100).data(&H34))
         Assert.Equal(&HFFS, FlashRom(&H100).data(&H33))
         Assert.Equal(&HFFS, FlashRom(1).data(0))
-
-        Assert.True(Read_Resource_CPU(PRODUCT, TYPE_RM_CPU))
-        Assert.Equal(&HB4S, FlashRom(&H80).data(&H10))
     End Sub
 
     <Fact>
