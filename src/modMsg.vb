@@ -30,42 +30,42 @@ Module modMsg
         ' A number not listed here leaves strBuff empty and MsgIcon at 0, so an empty box with
         ' only OK is shown.
         Select Case intMsg
-            ' Numbers 110 to 121 report a finished update and the version the unit now has.
-            Case 110
+            ' The MSG_COMPLETE_ messages report a finished update and the version the unit now has.
+            Case MSG_COMPLETE_DWT_B01
                 strBuff = "Firmware of DWT-B01 was updated to 1.31." & vbCrLf
                 strBuff &= "Please confirm a version from a VERSION menu of DWT-B01."
                 MsgIcon = MsgBoxStyle.Information
-            Case 111
+            Case MSG_COMPLETE_DWR_S01D
                 strBuff = "Firmware of DWR-S01D was updated to 1.10." & vbCrLf
                 strBuff &= "Please confirm a version from a VERSION menu of DWR-S01D."
                 MsgIcon = MsgBoxStyle.Information
-            Case 112
+            Case MSG_COMPLETE_DWT_P01
                 strBuff = "Firmware of DWT-P01 was updated to 1.21." & vbCrLf
                 strBuff &= "Please confirm a version from a VERSION menu of DWT-P01."
                 MsgIcon = MsgBoxStyle.Information
-            Case 113
+            Case MSG_COMPLETE_DWM_01
                 strBuff = "Firmware of DWM-01 was updated to 1.11." & vbCrLf
                 strBuff &= "Please confirm a version from a VERSION menu of DWM-01."
                 MsgIcon = MsgBoxStyle.Information
-            Case 114
+            Case MSG_COMPLETE_DWT_B01_E
                 strBuff = "Firmware of DWT-B01 was updated to 2.22." & vbCrLf
                 strBuff &= "Please confirm a version from a VERSION menu of DWT-B01."
                 MsgIcon = MsgBoxStyle.Information
-            Case 115
+            Case MSG_COMPLETE_DWT_P01_E
                 strBuff = "Firmware of DWT-P01 was updated to 2.11." & vbCrLf
                 strBuff &= "Please confirm a version from a VERSION menu of DWT-P01."
                 MsgIcon = MsgBoxStyle.Information
-            Case 120
+            Case MSG_COMPLETE_DWT_B01N
                 strBuff = "Firmware of DWT-B01N was updated to 1.01." & vbCrLf
                 strBuff &= "Please confirm a version from a VERSION menu of DWT-B01N."
                 MsgIcon = MsgBoxStyle.Information
-            Case 121
+            Case MSG_COMPLETE_DWM_02N
                 strBuff = "Firmware of DWM-02N was updated to 1.14." & vbCrLf
                 strBuff &= "Please confirm a version from a VERSION menu of DWM-02N."
                 MsgIcon = MsgBoxStyle.Information
             ' The text names the updater versions for the current PRODUCT. An unlisted product
             ' gives an empty body.
-            Case 11
+            Case MSG_VERSION
                 Select Case PRODUCT
                     Case PRODUCT_DWT_B01
                         strBuff = "Version 1.31 Updater"
@@ -87,10 +87,10 @@ Module modMsg
                         strBuff = "DWM-02N 1.14 Updater"
                 End Select
                 MsgIcon = MsgBoxStyle.OkOnly
-            Case 100
+            Case MSG_ERR_CONNECT
                 strBuff = "Please identify connection between "
                 ' An unlisted PRODUCT leaves the device name out of the sentence, as it does for
-                ' 102.
+                ' MSG_ERR_UPDATE.
                 Select Case PRODUCT
                     Case PRODUCT_DWT_B01
                         strBuff &= "DWT-B01"
@@ -108,10 +108,10 @@ Module modMsg
                 strBuff &= " and PC." & vbCrLf
                 strBuff &= "Or please install USB driver."
                 MsgIcon = MsgBoxStyle.Critical
-            Case 101
+            Case MSG_ERR_DESTINATION
                 strBuff = "Unknown destination was detected."
                 MsgIcon = MsgBoxStyle.Critical
-            Case 102
+            Case MSG_ERR_UPDATE
                 strBuff = "An error occurred during update. After rebooting "
                 Select Case PRODUCT
                     Case PRODUCT_DWT_B01
@@ -131,7 +131,7 @@ Module modMsg
                 MsgIcon = MsgBoxStyle.Critical
             ' Shows program details with the chosen destination and COM port. An empty port is
             ' shown as "Nothing".
-            Case 103
+            Case MSG_VERSION_DETAIL
                 Select Case PRODUCT
                     Case PRODUCT_DWT_B01
                         strBuff = "DWT-B01 Version 1.31/2.22 Updater"
@@ -157,10 +157,10 @@ Module modMsg
                     strBuff &= "Nothing"
                 End If
                 MsgIcon = MsgBoxStyle.OkOnly
-            Case 104
+            Case MSG_ERR_OLD_DWT_B01
                 strBuff = "Connected DWT-B01 does not support this software."
                 MsgIcon = MsgBoxStyle.Critical
-            Case 105
+            Case MSG_ERR_OLD_DWT_P01
                 strBuff = "Connected DWT-P01 does not support this software."
                 MsgIcon = MsgBoxStyle.Critical
         End Select
