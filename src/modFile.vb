@@ -56,27 +56,27 @@ Module modFile
         Select Case tgt
             Case PRODUCT_DWM_02N
                 Select Case type
-                    Case 22
+                    Case TYPE_CH_PLAN_J_WL
                         StrResource = My.Resources.Resource1.Channel_Plan_WL__V2_130918A
-                    Case 23
+                    Case TYPE_CH_PLAN_J_WM
                         StrResource = My.Resources.Resource1.Channel_Plan_WM__V2_130820A
-                    Case 24
+                    Case TYPE_CH_PLAN_J_WH
                         StrResource = My.Resources.Resource1.Channel_Plan_WH__V2_130820A
-                    Case 17
+                    Case TYPE_CH_PLAN_JB
                         StrResource = My.Resources.Resource1.Channel_Plan_JB__V2_130321A
-                    Case 25
+                    Case TYPE_CH_PLAN_J_1_2G
                         StrResource = My.Resources.Resource1.Channel_Plan_1_2G__V2_130918A
-                    Case 26
+                    Case TYPE_CH_PLAN_CE2127
                         StrResource = My.Resources.Resource1.Channel_Plan_CE21_27__V2_150714A
-                    Case 10
+                    Case TYPE_CH_PLAN_CE3338
                         StrResource = My.Resources.Resource1.Channel_Plan_CE33_38__V2_150226A
-                    Case 11
+                    Case TYPE_CH_PLAN_CE4248
                         StrResource = My.Resources.Resource1.Channel_Plan_CE42_48__V2_150226A
-                    Case 14
+                    Case TYPE_CH_PLAN_U1424
                         StrResource = My.Resources.Resource1.Channel_Plan_U14_25__V2_150226A
-                    Case 15
+                    Case TYPE_CH_PLAN_U3040
                         StrResource = My.Resources.Resource1.Channel_Plan_U30_41__V2_150226A
-                    Case 16
+                    Case TYPE_CH_PLAN_U4250
                         StrResource = My.Resources.Resource1.Channel_Plan_U42_51__V2_150226A
                 End Select
             Case Else
@@ -129,7 +129,7 @@ Module modFile
                     For Index = 0 To ByteCount - 1
                         PageDataEeprom(PageDataIndex) = Val("&H" & Mid(LineBuffer, 10 + Index * 2, 2) & "&")
                         PageDataIndex = PageDataIndex + 1
-                        If PageDataIndex = 32 Then
+                        If PageDataIndex = PAGE_DATA_SIZE_EEPROM Then
                             PageDataIndex = 0
                             ' CurrentAddress is still the address of the byte just stored, so
                             ' minus 31 gives the page start: a byte at 0x021F closes the page at
@@ -219,9 +219,9 @@ Err_Render:
         Select Case tgt
             Case PRODUCT_DWM_02N
                 Select Case type
-                    Case 0
+                    Case TYPE_MAIN_CPU
                         StrResource = My.Resources.Resource1.DWM_02N_CPU_V1_14_180510A
-                    Case 1
+                    Case TYPE_RM_CPU
                         StrResource = My.Resources.Resource1.DWT_B01_RM_130805A
                     Case Else
                         Return False
@@ -254,7 +254,7 @@ Err_Render:
                         ' Pages are added up to the one holding CurrentAddress. Each is prefilled
                         ' with 0xFF and given start index * 256, so gaps between records read as
                         ' 0xFF.
-                        Do While UBound(FlashRom) < CurrentAddress \ 256
+                        Do While UBound(FlashRom) < CurrentAddress \ PAGE_DATA_SIZE_CPU
                             ReDim Preserve FlashRom(UBound(FlashRom) + 1)
                             FlashRom(UBound(FlashRom)).Initialize()
                             ReDim Preserve ReadFlashRom(UBound(ReadFlashRom) + 1)
@@ -263,11 +263,11 @@ Err_Render:
                                 FlashRom(UBound(FlashRom)).data(i) = &HFF
                                 ReadFlashRom(UBound(ReadFlashRom)).data(i) = &HFF
                             Next i
-                            FlashRom(UBound(FlashRom)).PageStartAddress = UBound(FlashRom) * 256
-                            ReadFlashRom(UBound(ReadFlashRom)).PageStartAddress = UBound(ReadFlashRom) * 256
+                            FlashRom(UBound(FlashRom)).PageStartAddress = UBound(FlashRom) * PAGE_DATA_SIZE_CPU
+                            ReadFlashRom(UBound(ReadFlashRom)).PageStartAddress = UBound(ReadFlashRom) * PAGE_DATA_SIZE_CPU
                         Loop
                         ' Address 0x10034 goes to page 0x100, slot 0x34.
-                        FlashRom(CurrentAddress \ 256).data(CurrentAddress Mod 256) = Val("&H" & Mid(LineBuffer, 10 + Index * 2, 2) & "&")
+                        FlashRom(CurrentAddress \ PAGE_DATA_SIZE_CPU).data(CurrentAddress Mod PAGE_DATA_SIZE_CPU) = Val("&H" & Mid(LineBuffer, 10 + Index * 2, 2) & "&")
                         CurrentAddress = CurrentAddress + 1
                     Next Index
 
@@ -334,7 +334,7 @@ Err_Render:
 
                         PageData(PageDataIndex) = Val("&H" & Mid(LineBuffer, 10 + Index * 2, 2) & "&")
                         PageDataIndex = PageDataIndex + 1
-                        If PageDataIndex = 256 Then
+                        If PageDataIndex = PAGE_DATA_SIZE_CPU Then
                             PageDataIndex = 0
                             ' A byte at 0x12FF completes the page and gives a page start of 0x12FF
                             ' - 255 = 0x1200.

@@ -24,13 +24,13 @@ Module modProgressBar
     '引数     : スタイル
     '-----------------------------------------------------------------------------------------------------------------
     Public Sub ControlBarStyleProgressBar(ByVal style As Integer)
-        ' Only 1, 2 and 3 change the style. Other values leave it unchanged.
+        ' Only the STYLE_ values change the style. Other values leave it unchanged.
         Select Case style
-            Case 1
+            Case STYLE_BLOCKS
                 FrmMain.PrgBarUpdate.Style = ProgressBarStyle.Blocks
-            Case 2
+            Case STYLE_CONTINUOUTS
                 FrmMain.PrgBarUpdate.Style = ProgressBarStyle.Continuous
-            Case 3
+            Case STYLE_MARQUEE
                 FrmMain.PrgBarUpdate.Style = ProgressBarStyle.Marquee
         End Select
     End Sub
