@@ -6,10 +6,7 @@ Module modDefine
     Public Const STR_GUI_VERSION As String = "1.03"
     Public Const STR_VER_DATE As String = "180517A"
     Public Const STR_REV As String = "rev.2"
-    ''' <summary>
-    ''' Equals TARGET_DWM_02N. Keep the two in step.
-    ''' </summary>
-    Public Const DEF_TARGET As Short = 10
+    Public Const DEF_TARGET As Short = TARGET_DWM_02N
     ' 対象製品
     Public Const PRODUCT As Short = DEF_TARGET
     Public Const REV_FLG As Boolean = False
