@@ -1,8 +1,6 @@
 Option Compare Text
 Option Explicit On
 
-Imports System.Windows.Forms
-
 ''' <summary>
 ''' Parses the hex-record images into page arrays. The address and page variables below are shared
 ''' by all three readers, and each reader resets them on entry, so only one read may run at a time.

@@ -1,9 +1,5 @@
 Option Explicit On
 
-Imports Microsoft.VisualBasic
-Imports System
-Imports System.Windows.Forms
-
 ''' <summary>
 ''' Builds and shows user messages chosen by number. Product-specific text follows the global
 ''' PRODUCT.

@@ -1,8 +1,5 @@
 Option Explicit On
 
-Imports Microsoft.VisualBasic
-Imports System.Windows.Forms
-
 ''' <summary>
 ''' Wraps the progress bar and label of the default FrmMain instance. As Windows Forms controls,
 ''' they must be used only from the UI thread.
