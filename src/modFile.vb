@@ -28,9 +28,9 @@ Module modFile
         '機能     : リソースファイルを読み込み変数に格納する
         '-----------------------------------------------------------------------------------------------------------------
         Dim sRecordType As Short, ByteCount As Short, i As Short
-        Dim p_iTmpCount As Long, LineData As Long, Index As Object, StrResource As String
-        ' Any runtime error while parsing jumps to Err_Render and returns False.
-        On Error GoTo Err_Render
+        Dim ReadIndex As Long, LineSize As Long, Index As Object, StrResource As String
+        ' Any runtime error while parsing jumps to Err_Read and returns False.
+        On Error GoTo Err_Read
         StrResource = ""
 
         ReDim Eeprom(0)
@@ -48,9 +48,9 @@ Module modFile
         StartAddress = 0
 
         Dim LineBuffer As String = ""
-        ' p_iTmpCount is the 1-based read position in StrResource, and IsReadComplete moves it
+        ' ReadIndex is the 1-based read position in StrResource, and IsReadComplete moves it
         ' past each line.
-        p_iTmpCount = 1
+        ReadIndex = 1
         Select Case tgt
             Case PRODUCT_DWM_02N
                 Select Case type
@@ -88,7 +88,7 @@ Module modFile
 
         ' Each line has Intel HEX layout: byte count at 2-3, address at 4-7, record type at 8-9,
         ' data from 10.
-        Do Until IsReadComplete(StrResource, LineBuffer, p_iTmpCount, LineData) = True
+        Do Until IsReadComplete(StrResource, LineBuffer, ReadIndex, LineSize) = True
 
             sRecordType = Val("&H" & Mid(LineBuffer, 8, 2) & "&")
 
@@ -176,7 +176,7 @@ Module modFile
         Loop
 
         Return True
-Err_Render:
+Err_Read:
         Return False
     End Function
 
@@ -190,10 +190,10 @@ Err_Render:
         '機能     : リソースファイルを読み込み変数に格納する
         '-----------------------------------------------------------------------------------------------------------------
         Dim sRecordType As Short, ByteCount As Short, Index As Object, i As Short
-        Dim p_iTmpCount As Long, LineData As Long
+        Dim ReadIndex As Long, LineSize As Long
         Dim StrResource As String
 
-        On Error GoTo Err_Render
+        On Error GoTo Err_Read
 
         ReDim FlashRom(0)
         FlashRom(0).Initialize()
@@ -212,7 +212,7 @@ Err_Render:
         StartAddress = 0
 
         Dim LineBuffer As String = ""
-        p_iTmpCount = 1
+        ReadIndex = 1
 
         Select Case tgt
             Case PRODUCT_DWM_02N
@@ -230,7 +230,7 @@ Err_Render:
 
         StrResource = StrResource.Replace(vbCrLf, vbLf)
 
-        Do Until IsReadComplete(StrResource, LineBuffer, p_iTmpCount, LineData) = True
+        Do Until IsReadComplete(StrResource, LineBuffer, ReadIndex, LineSize) = True
 
             sRecordType = Val("&H" & Mid(LineBuffer, 8, 2) & "&")
 
@@ -273,7 +273,7 @@ Err_Render:
         Loop
 
         Return True
-Err_Render:
+Err_Read:
         Return False
     End Function
 
@@ -287,10 +287,10 @@ Err_Render:
         '機能     : リソースファイルを読み込み変数に格納する
         '-----------------------------------------------------------------------------------------------------------------
         Dim sRecordType As Short, ByteCount As Short, Index As Object, i As Short
-        Dim p_iTmpCount As Long, LineData As Long
+        Dim ReadIndex As Long, LineSize As Long
         Dim StrResource As String = ""
 
-        On Error GoTo Err_Render
+        On Error GoTo Err_Read
 
         ReDim FlashRom(0)
         FlashRom(0).Initialize()
@@ -306,13 +306,13 @@ Err_Render:
         StartAddress = 0
 
         Dim LineBuffer As String = ""
-        p_iTmpCount = 1
+        ReadIndex = 1
 
         StrResource = My.Resources.Resource1.DWM_02N_FPGA_171017A
 
         StrResource = StrResource.Replace(vbCrLf, vbLf)
 
-        Do Until IsReadComplete(StrResource, LineBuffer, p_iTmpCount, LineData) = True
+        Do Until IsReadComplete(StrResource, LineBuffer, ReadIndex, LineSize) = True
 
             sRecordType = Val("&H" & Mid(LineBuffer, 8, 2) & "&")
 
@@ -365,7 +365,7 @@ Err_Render:
         Loop
 
         Return True
-Err_Render:
+Err_Read:
         Return False
     End Function
 
