@@ -371,16 +371,16 @@ Err_Read:
 
 
     ''' <summary>
-    ''' Copies the next LF-terminated line, from the 1-based pStartIndex, into pTmp and returns
+    ''' Copies the next LF-terminated line, from the 1-based pStartIndex, into pLine and returns
     ''' False. Returns True once no LF remains. Text after the last LF is never returned, so the
     ''' final record needs a trailing line feed.
     ''' </summary>
-    Private Function IsReadComplete(ByRef pStrRsrc As String, ByRef pTmp As String, _
+    Private Function IsReadComplete(ByRef pStrRsrc As String, ByRef pLine As String, _
                                     ByRef pStartIndex As Long, ByRef pBackGetSize As Long) As Boolean
         '-----------------------------------------------------------------------------------------------------------------
         '機能     : 終了超過判定
         '-----------------------------------------------------------------------------------------------------------------
-        Dim lIndex As Long, tmpRet As Boolean
+        Dim lIndex As Long
 
         lIndex = InStr(CInt(pStartIndex), pStrRsrc, vbLf)
 
@@ -390,19 +390,18 @@ Err_Read:
         If lIndex > 0& Then
 
             ' 終端文字までのサイズでデータを読み取る
-            pTmp = Mid(pStrRsrc, CInt(pStartIndex), CInt(pBackGetSize - 1&))
+            pLine = Mid(pStrRsrc, CInt(pStartIndex), CInt(pBackGetSize - 1&))
 
-            ' 読み込みバッファの開始開始インデックスを更新
+            ' 読み込みバッファの開始インデックスを更新
             pStartIndex = pStartIndex + pBackGetSize
 
             ' 終了していない
-            tmpRet = False
+            IsReadComplete = False
         Else
             ' 終了済み
-            tmpRet = True
+            IsReadComplete = True
 
         End If
-        IsReadComplete = tmpRet
 
     End Function
 
