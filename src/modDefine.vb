@@ -323,7 +323,7 @@ Module modDefine
     ''' These are one above the Windows Forms ProgressBarStyle values (Blocks 0, Continuous 1,
     ''' Marquee 2), so they cannot be cast straight to ProgressBar.Style.
     ''' </summary>
-    Public Const STYLE_CONTINUOUTS As Integer = 2
+    Public Const STYLE_CONTINUOUS As Integer = 2
     Public Const STYLE_MARQUEE As Integer = 3
 
     ' Intel HEX レコードタイプ

@@ -25,7 +25,7 @@ Module modProgressBar
         Select Case style
             Case STYLE_BLOCKS
                 FrmMain.PrgBarUpdate.Style = ProgressBarStyle.Blocks
-            Case STYLE_CONTINUOUTS
+            Case STYLE_CONTINUOUS
                 FrmMain.PrgBarUpdate.Style = ProgressBarStyle.Continuous
             Case STYLE_MARQUEE
                 FrmMain.PrgBarUpdate.Style = ProgressBarStyle.Marquee

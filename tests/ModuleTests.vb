@@ -46,7 +46,7 @@ Public Class ModuleTests
     Public Sub BarStyleFollowsStyleConstantsAndIgnoresOthers()
         ControlBarStyleProgressBar(STYLE_MARQUEE)
         Assert.Equal(ProgressBarStyle.Marquee, Main.PrgBarUpdate.Style)
-        ControlBarStyleProgressBar(STYLE_CONTINUOUTS)
+        ControlBarStyleProgressBar(STYLE_CONTINUOUS)
         Assert.Equal(ProgressBarStyle.Continuous, Main.PrgBarUpdate.Style)
         ControlBarStyleProgressBar(0)
         Assert.Equal(ProgressBarStyle.Continuous, Main.PrgBarUpdate.Style)
