@@ -113,11 +113,11 @@ Module modDefine
     Public Const ENTER_APPLY As Short = 9
 
     ' Update 対象定数
-    Public Const TARGET_DWT_B01 As Short = 1
     ''' <summary>
     ''' Each TARGET value equals the KIND value of the same device. Targets 5 and 6 have no KIND
     ''' entry.
     ''' </summary>
+    Public Const TARGET_DWT_B01 As Short = 1
     Public Const TARGET_DWR_S01D As Short = 2
     Public Const TARGET_DWT_P01 As Short = 3
     Public Const TARGET_DWM_01 As Short = 4
@@ -318,11 +318,11 @@ Module modDefine
     Public Const CH_PLAN_J1_2G As Short = 114
 
     ' 転送中文字表記
-    Public Const STYLE_BLOCKS As Integer = 1
     ''' <summary>
     ''' These are one above the Windows Forms ProgressBarStyle values (Blocks 0, Continuous 1,
     ''' Marquee 2), so they cannot be cast straight to ProgressBar.Style.
     ''' </summary>
+    Public Const STYLE_BLOCKS As Integer = 1
     Public Const STYLE_CONTINUOUS As Integer = 2
     Public Const STYLE_MARQUEE As Integer = 3
 
@@ -381,11 +381,11 @@ Module modDefine
 
     '----------------------------------------------------------
     ' EEPROM SIZE
-    Public Const MAX_V1_TX_EEPROM_SIZE As Integer = 4095
     ''' <summary>
     ''' These are highest addresses, not byte counts. 4095 covers 4096 bytes and 8191 covers 8192,
     ''' so a loop over every address runs To the value.
     ''' </summary>
+    Public Const MAX_V1_TX_EEPROM_SIZE As Integer = 4095
     Public Const MAX_V2_TX_EEPROM_SIZE As Integer = 8191
     Public Const MAX_MAIN_EEPROM_PAGE As Integer = 8
     Public Const MAX_TX_EEPROM_PAGE As Integer = 32
